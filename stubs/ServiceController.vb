@@ -1,0 +1,58 @@
+' Stand-in for System.ServiceProcess.ServiceController, the Windows Service Control Manager, which
+' Mono does not implement; compiled into the program only when it isn't built on Windows.
+' A registered service is a file, named after it, in the folder that TEXTMARSHAL_SCM_DIR names; the
+' file holds the service's state. stubs/sc.exe registers services there.
+Imports System.IO
+Imports System.ServiceProcess
+
+Public Class ServiceController
+    Private ReadOnly Name As String
+
+    Public Sub New(ByVal Name As String)
+        Me.Name = Name
+    End Sub
+
+    ''' <summary>
+    ''' The service's name; throws if no service of that name is registered
+    ''' </summary>
+    Public ReadOnly Property ServiceName As String
+        Get
+            If Not File.Exists(StateFile) Then Throw New InvalidOperationException("Service " & Name & " was not found on computer '.'.")
+            Return Name
+        End Get
+    End Property
+
+    Public ReadOnly Property Status As ServiceControllerStatus
+        Get
+            Return [Enum].Parse(GetType(ServiceControllerStatus), File.ReadAllText(StateFile).Trim())
+        End Get
+    End Property
+
+    Public Sub Start()
+        SetStatus(ServiceControllerStatus.Running)
+    End Sub
+
+    Public Sub [Stop]()
+        SetStatus(ServiceControllerStatus.Stopped)
+    End Sub
+
+    Public Sub WaitForStatus(ByVal Desired As ServiceControllerStatus, ByVal Timeout As TimeSpan)
+        Dim Deadline As Date = Now + Timeout
+        While Status <> Desired
+            If Now > Deadline Then Throw New System.ServiceProcess.TimeoutException("Time out has expired and the operation has not been completed.")
+            Threading.Thread.Sleep(100)
+        End While
+    End Sub
+
+    Private ReadOnly Property StateFile As String
+        Get
+            Return Path.Combine(Environment.GetEnvironmentVariable("TEXTMARSHAL_SCM_DIR"), Name)
+        End Get
+    End Property
+
+    Private Sub SetStatus(ByVal NewStatus As ServiceControllerStatus)
+        ' Reading ServiceName throws for a service that isn't registered.
+        ServiceName.ToString()
+        File.WriteAllText(StateFile, NewStatus.ToString())
+    End Sub
+End Class
