@@ -6,7 +6,7 @@ cd "$(dirname "$0")"
 apt-get update -q
 DEBIAN_FRONTEND=noninteractive apt-get install -y -q --no-install-recommends mono-runtime mono-devel \
     libmono-system-windows-forms4.0-cil libmono-system-data4.0-cil libmono-system-serviceprocess4.0-cil \
-    xvfb xauth unixodbc unixodbc-dev odbcinst gcc
+    xvfb xauth unixodbc unixodbc-dev odbcinst gcc libc6-dev
 gcc -shared -fPIC -Wall -o stubs/sosodbc/libsosodbc.so stubs/sosodbc/sosodbc.c
 printf '[SOS stand-in]\nDriver=%s\n' "$PWD/stubs/sosodbc/libsosodbc.so" | odbcinst -i -d -r
 dotnet build tests/TextMarshalManagement.Tests.vbproj
