@@ -57,7 +57,7 @@ Module Harness
     Function OpenManager(ByVal Config As String, Optional ByVal ServiceState As String = "Stopped") As Manager
         Directory.CreateDirectory("\TextMarshal")
         File.WriteAllText("\TextMarshal\textmarshal.cfg", Config)
-        File.WriteAllText(Path.Combine(Environment.GetEnvironmentVariable("TEXTMARSHAL_SCM_DIR"), "TextMarshal"), ServiceState)
+        File.WriteAllText(ServiceFile, ServiceState)
         Dim Main As Manager = Global.TextMarshal.Management.My.MyProject.Forms.Manager
         Main.Show()
         Application.DoEvents()
@@ -65,19 +65,28 @@ Module Harness
     End Function
 
     ''' <summary>
+    ''' The file in which the SCM stand-in keeps the TextMarshal service's state
+    ''' </summary>
+    ReadOnly Property ServiceFile As String
+        Get
+            Return Path.Combine(Environment.GetEnvironmentVariable("TEXTMARSHAL_SCM_DIR"), "TextMarshal")
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The row of the Settings list for the setting with this name
+    ''' </summary>
+    Function SettingItem(ByVal Main As Manager, ByVal ShortName As String) As ListViewItem
+        Return Main.CfCurrentVal.Items.Cast(Of ListViewItem).Single(Function(Item) Item.Text = ShortName)
+    End Function
+
+    ''' <summary>
     ''' Picks the setting with this name on the Settings tab
     ''' </summary>
     Sub SelectSetting(ByVal Main As Manager, ByVal ShortName As String)
         Main.Tabs.SelectedTab = Main.TabConfig
-        Main.CfCurrentVal.Items.Cast(Of ListViewItem).Single(Function(Item) Item.Text = ShortName).Selected = True
+        SettingItem(Main, ShortName).Selected = True
     End Sub
-
-    ''' <summary>
-    ''' The value that the Settings list shows for this setting
-    ''' </summary>
-    Function ListedValue(ByVal Main As Manager, ByVal ShortName As String) As String
-        Return Main.CfCurrentVal.Items.Cast(Of ListViewItem).Single(Function(Item) Item.Text = ShortName).SubItems(1).Text
-    End Function
 
     ''' <summary>
     ''' Clicks a link as the mouse does, which raises both Click and LinkClicked

@@ -11,8 +11,8 @@ Public Class ManagerTests
     Sub OpenListsEverySettingWithItsValue()
         OnUiThread(Sub()
                        Dim Main As Manager = OpenManager(Config)
-                       Assert.Equal("See you at %TIME%", ListedValue(Main, "Reminder SMS"))
-                       Assert.Equal("", ListedValue(Main, "Earliest send time"))
+                       Assert.Equal("See you at %TIME%", SettingItem(Main, "Reminder SMS").SubItems(1).Text)
+                       Assert.Equal("", SettingItem(Main, "Earliest send time").SubItems(1).Text)
                        Assert.Equal(36, Main.CfCurrentVal.Items.Count)
                        Assert.Equal("DRX", Main.PnData.Rows(0).Cells(0).Value)
                        Assert.Equal("Dr X", Main.PnData.Rows(0).Cells(1).Value)
@@ -32,12 +32,12 @@ Public Class ManagerTests
                            SelectSetting(Main, Check(0))
                            Main.CfNewVal.Text = " " & Check(2) & " "
                            Assert.Empty(Answering(AddressOf Main.CfOk.PerformClick))
-                           Assert.Equal(Check(2), ListedValue(Main, Check(0)))
+                           Assert.Equal(Check(2), SettingItem(Main, Check(0)).SubItems(1).Text)
                            Assert.Equal(Check(2), Main.ConfigItemOrBlank(Check(1)))
 
                            Main.CfNewVal.Text = Check(3)
                            Assert.Equal({"The new value is not in an understandable format."}, Answering(AddressOf Main.CfOk.PerformClick, Press(DialogResult.OK)))
-                           Assert.Equal(Check(2), ListedValue(Main, Check(0)))
+                           Assert.Equal(Check(2), SettingItem(Main, Check(0)).SubItems(1).Text)
                            Assert.Equal(Check(2), Main.ConfigItemOrBlank(Check(1)))
                        Next
                    End Sub)

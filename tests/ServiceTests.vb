@@ -1,6 +1,4 @@
 Public Class ServiceTests
-    Private ReadOnly ServiceFile As String = Path.Combine(Environment.GetEnvironmentVariable("TEXTMARSHAL_SCM_DIR"), "TextMarshal")
-
     <Fact>
     Sub StartAndStopChangeTheServiceAndTheCaption()
         OnUiThread(Sub()

@@ -14,7 +14,7 @@ Public Class WeekEditTests
                                  End Sub)
                        Assert.Equal("Saturday|", Shown)
                        Dim Plan As String = "Saturday,Monday,Tuesday,Wednesday,Thursday,Friday,Friday"
-                       Assert.Equal(Plan, ListedValue(Main, "Week plan"))
+                       Assert.Equal(Plan, SettingItem(Main, "Week plan").SubItems(1).Text)
                        Assert.Equal(Plan, Main.ConfigItemOrBlank("sendon"))
 
                        Answering(Sub() ClickLink(Main.CfCharCount),
@@ -22,7 +22,7 @@ Public Class WeekEditTests
                                      CType(Dialog, WeekEdit).WeSunday.SelectedItem = "Monday"
                                      CType(Dialog, WeekEdit).WeCancel.PerformClick()
                                  End Sub)
-                       Assert.Equal(Plan, ListedValue(Main, "Week plan"))
+                       Assert.Equal(Plan, SettingItem(Main, "Week plan").SubItems(1).Text)
                        Assert.Equal(Plan, Main.ConfigItemOrBlank("sendon"))
                    End Sub)
     End Sub
