@@ -12,8 +12,6 @@
 #include <sql.h>
 #include <sqlext.h>
 
-#define NOT_AUTHENTICATED "Authentication violation: CONNECTION_AUTHENTICATION must be set before any other statement"
-
 /* Every handle starts with its last error, so the diagnostics calls can read any of them. */
 typedef struct { char state[6]; char message[512]; } Diag;
 typedef struct { Diag diag; } Env;
@@ -111,13 +109,11 @@ static SQLRETURN run(Stmt *stmt, const char *sql)
     const char *rest;
     char name[300], password[300];
     stmt->diag.state[0] = 0;
-    if ((rest = after(sql, " SET TEMPORARY OPTION "))) {
-        if (after(rest, "CONNECTION_AUTHENTICATION = '")) stmt->dbc->authenticated = 1;
-        else if (!stmt->dbc->authenticated) return fail(stmt, "28000", NOT_AUTHENTICATED);
-        else if (!strchr(rest, '=')) return fail(stmt, "42000", "Syntax error in SET TEMPORARY OPTION");
-        return SQL_SUCCESS;
-    }
-    if (!stmt->dbc->authenticated) return fail(stmt, "28000", NOT_AUTHENTICATED);
+    if ((rest = after(sql, " SET TEMPORARY OPTION ")) && after(rest, "CONNECTION_AUTHENTICATION = '"))
+        stmt->dbc->authenticated = 1;
+    if (!stmt->dbc->authenticated)
+        return fail(stmt, "28000", "Authentication violation: CONNECTION_AUTHENTICATION must be set before any other statement");
+    if (rest) return strchr(rest, '=') ? SQL_SUCCESS : fail(stmt, "42000", "Syntax error in SET TEMPORARY OPTION");
     if ((rest = after(sql, " CALL sp_addlogin ( ? , ? ) ")) && !*rest) {
         if (!stmt->params[0].value || !stmt->params[1].value) return fail(stmt, "07002", "sp_addlogin needs a name and a password");
         param_text(&stmt->params[0], name, sizeof name);
@@ -181,22 +177,27 @@ SQLRETURN SQL_API SQLDisconnect(SQLHDBC hdbc)
     return SQL_SUCCESS;
 }
 
-SQLRETURN SQL_API SQLExecDirect(SQLHSTMT hstmt, SQLCHAR *text, SQLINTEGER length)
+/* Keeps the statement's text. Called directly, not through SQLPrepare, which the driver manager
+ * that loaded this library would answer in its place. */
+static void keep_text(Stmt *stmt, SQLCHAR *text, SQLINTEGER length)
 {
-    Stmt *stmt = hstmt;
     snprintf(stmt->sql, sizeof stmt->sql, "%.*s", length == SQL_NTS ? (int)sizeof stmt->sql : (int)length, (char *)text);
-    return run(stmt, stmt->sql);
 }
 
 SQLRETURN SQL_API SQLPrepare(SQLHSTMT hstmt, SQLCHAR *text, SQLINTEGER length)
 {
-    Stmt *stmt = hstmt;
-    snprintf(stmt->sql, sizeof stmt->sql, "%.*s", length == SQL_NTS ? (int)sizeof stmt->sql : (int)length, (char *)text);
+    keep_text(hstmt, text, length);
     return SQL_SUCCESS;
 }
 
 SQLRETURN SQL_API SQLExecute(SQLHSTMT hstmt)
 {
+    return run(hstmt, ((Stmt *)hstmt)->sql);
+}
+
+SQLRETURN SQL_API SQLExecDirect(SQLHSTMT hstmt, SQLCHAR *text, SQLINTEGER length)
+{
+    keep_text(hstmt, text, length);
     return run(hstmt, ((Stmt *)hstmt)->sql);
 }
 
