@@ -131,13 +131,16 @@ Public Class Manager
                          Dim Buffer As Date = #12/20/1998#
                          Return Date.TryParse(s, Buffer)
                      End Function
+        ' For the times whose descriptions say to leave them blank to disable them.
+        Dim IsTimeOrBlank = Function(s As String) s = "" OrElse IsTime(s)
         Dim IsBoolean = Function(s) As Boolean
                             Dim Buffer As Boolean
                             Return Boolean.TryParse(s, Buffer)
                         End Function
         ' This checks only that there are exactly seven comma-separated parts ("a,b,c,d,e,f,g"
-        ' passes); the parts themselves aren't checked. A blank value has one part, so it fails.
-        Dim IsWeekPlan = Function(s As String) s.Split(","c).Length = 7
+        ' passes); the parts themselves aren't checked. A blank value also passes, as the week
+        ' plans are left blank to fall back on the weekend jump or to disable second reminders.
+        Dim IsWeekPlan = Function(s As String) s = "" OrElse s.Split(","c).Length = 7
         ' Accepts "+" followed by 11 characters that parse as a Long, for 12 characters in all.
         Dim IsNumber = Function(s As String) s.StartsWith("+") And s.Length = 12 AndAlso Long.TryParse(s.Substring(1), 0)
 
@@ -157,7 +160,7 @@ Public Class Manager
 
         NewConfig("sendtime", "Earliest send time", IsTime, "Earliest time of day when reminders can be sent", SpecialSetting.Normal)
         NewConfig("lastsendtime", "Latest send time", IsTime, "Latest time of day when reminders can be sent", SpecialSetting.Normal)
-        NewConfig("checktime", "Delivery check time", IsTime, "Time of day to check confirmation rate and send alert if low (leave blank to disable)", SpecialSetting.Normal)
+        NewConfig("checktime", "Delivery check time", IsTimeOrBlank, "Time of day to check confirmation rate and send alert if low (leave blank to disable)", SpecialSetting.Normal)
 
         NewConfig("oktextflag", "'OK to text' indicator", IsAnything, "Word in patient's extension field that indicates consent to receive text reminders", SpecialSetting.Normal) 'Would be nicer selected from a dropdown, but chicken and egg on querying the database
         NewConfig("ignoreappttypes", "Ignored appointment types", IsAnything, "Comma-separated list of appointment type IDs to not send reminders for", SpecialSetting.Normal)
@@ -168,7 +171,7 @@ Public Class Manager
         NewConfig("weekendjump", "Weekend jump", IsAnything, "When to send for Monday's appointments if 'week plan' is blank: 'Sunday', 'Saturday', or 'Friday'", SpecialSetting.Normal)
 
         NewConfig("remindon", "Second reminder plan", IsWeekPlan, "Comma-separated list, starting Sunday, of which day to send each day's second reminders on (leave blank to disable)", SpecialSetting.WeekEdit)
-        NewConfig("remindtime", "Second reminder send time", IsTime, "Earliest time of day when second reminders can be sent (leave blank to disable)", SpecialSetting.Normal)
+        NewConfig("remindtime", "Second reminder send time", IsTimeOrBlank, "Earliest time of day when second reminders can be sent (leave blank to disable)", SpecialSetting.Normal)
         NewConfig("remindprefix", "Second reminder prefix", IsAnything, "Prefix for second-reminder SMS messages", SpecialSetting.SMS)
 
         NewConfig("defaultarea", "Default area code", IsAnything, "Area code to use when not specified in the database", SpecialSetting.Normal)
@@ -263,6 +266,8 @@ Public Class Manager
         Dim NewCommandText As String = "Start"
         Dim StatusName As String = "in an unknown state"
 
+        ' Status keeps the state it last read until Refresh, so it is re-read on every update.
+        TMService.Refresh()
         ' Paused, PausePending and ContinuePending fall through to the defaults: button disabled,
         ' "Please wait..." and "in an unknown state".
         Select Case TMService.Status
@@ -357,23 +362,26 @@ Public Class Manager
     Private Sub ServiceWatcher_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles ServiceWatcher.DoWork
         ' WaitForStatus throws if the service hasn't reached the state within 15 seconds.
         Dim Timeout As TimeSpan = TimeSpan.FromSeconds(15)
-        If Stopping Then
-            TMService.WaitForStatus(ServiceControllerStatus.Stopped, Timeout)
-        Else
-            TMService.WaitForStatus(ServiceControllerStatus.Running, Timeout)
-        End If
-        ' Set only by ButtonSave_Click. Once the stop has been waited for, the service is started
-        ' again.
-        If Restarting Then
-            'Restart service
-            TMService.Start()
-            ' DoWork runs off the UI thread, so control updates have to go through Invoke.
-            Me.Invoke(Sub() UpdateServiceStatus())
-            TMService.WaitForStatus(ServiceControllerStatus.Running, Timeout)
-        End If
-        ' This is cleared after every wait, so a later plain Start or Stop doesn't trigger a
-        ' restart.
-        Restarting = False
+        Try
+            If Stopping Then
+                TMService.WaitForStatus(ServiceControllerStatus.Stopped, Timeout)
+            Else
+                TMService.WaitForStatus(ServiceControllerStatus.Running, Timeout)
+            End If
+            ' Set only by ButtonSave_Click. Once the stop has been waited for, the service is started
+            ' again.
+            If Restarting Then
+                'Restart service
+                TMService.Start()
+                ' DoWork runs off the UI thread, so control updates have to go through Invoke.
+                Me.Invoke(Sub() UpdateServiceStatus())
+                TMService.WaitForStatus(ServiceControllerStatus.Running, Timeout)
+            End If
+        Finally
+            ' This is cleared after every wait, even one that timed out, so a later plain Start or
+            ' Stop doesn't trigger a restart.
+            Restarting = False
+        End Try
         Me.Invoke(Sub() UpdateServiceStatus())
     End Sub
 
@@ -392,17 +400,19 @@ Public Class Manager
             Case SpecialSetting.ConnTest
                 'Try to connect
                 Try
-                    Dim TestConn As New OdbcConnection
-                    TestConn.ConnectionString = GetConString()
-                    TestConn.Open()
-                    'Send the auth string
-                    Dim AuthCmd As OdbcCommand = TestConn.CreateCommand()
-                    ' The authentication command must be the first statement on each newly opened
-                    ' connection.
-                    AuthCmd.CommandText = SosAuthCommand
-                    AuthCmd.ExecuteNonQuery()
+                    ' Using also releases the connection when the test fails.
+                    Using TestConn As New OdbcConnection
+                        TestConn.ConnectionString = GetConString()
+                        TestConn.Open()
+                        'Send the auth string
+                        Dim AuthCmd As OdbcCommand = TestConn.CreateCommand()
+                        ' The authentication command must be the first statement on each newly opened
+                        ' connection.
+                        AuthCmd.CommandText = SosAuthCommand
+                        AuthCmd.ExecuteNonQuery()
 
-                    TestConn.Dispose() 'Actually close the connection
+                        TestConn.Dispose() 'Actually close the connection
+                    End Using
 
                     MsgBox("The connection test was successful.", MsgBoxStyle.Information)
                 Catch ex As Exception
@@ -421,6 +431,7 @@ Public Class Manager
                 If ProvisionSuper.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Configuration("username") = ProvisionSuper.NewUsername
                     Configuration("password") = ProvisionSuper.NewPassword
+                    ChangesMade = True
                     For Each SettingItem As ListViewItem In CfCurrentVal.Items
                         Select Case CType(SettingItem.Tag, TMSetting).TechName
                             Case "username"

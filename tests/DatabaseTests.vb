@@ -63,6 +63,8 @@ Public Class DatabaseTests
                        Assert.Equal("textmarshal", Main.ConfigItemOrBlank("username"))
                        Assert.Equal("tm-secret", Main.ConfigItemOrBlank("password"))
                        Assert.Equal(Success, TestDb(Main))
+                       ' The new credentials are unsaved changes.
+                       Assert.Equal({"Are you sure you want to exit without saving configuration changes?"}, Answering(AddressOf Main.ButtonCancel.PerformClick, Press(DialogResult.No)))
                    End Sub)
     End Sub
 End Class

@@ -40,6 +40,14 @@ Public Class ManagerTests
                            Assert.Equal(Check(2), SettingItem(Main, Check(0)).SubItems(1).Text)
                            Assert.Equal(Check(2), Main.ConfigItemOrBlank(Check(1)))
                        Next
+
+                       ' Settings described as "leave blank to disable" take a blank value.
+                       For Each ShortName In {"Second reminder plan", "Delivery check time"}
+                           SelectSetting(Main, ShortName)
+                           Main.CfNewVal.Text = ""
+                           Assert.Empty(Answering(AddressOf Main.CfOk.PerformClick))
+                           Assert.Equal("", SettingItem(Main, ShortName).SubItems(1).Text)
+                       Next
                    End Sub)
     End Sub
 

@@ -13,6 +13,11 @@ Public Class ServiceTests
                        WaitWhile(Function() Main.ServiceWatcher.IsBusy)
                        Assert.Equal("Stopped", File.ReadAllText(ServiceFile))
                        Assert.Equal("Start", Main.SsStartStop.Text)
+
+                       ' Started outside this window: the timer's poll shows it.
+                       File.WriteAllText(ServiceFile, "Running")
+                       WaitWhile(Function() Main.SsStartStop.Text = "Start")
+                       Assert.Equal("Stop", Main.SsStartStop.Text)
                    End Sub)
     End Sub
 
