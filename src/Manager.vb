@@ -578,7 +578,7 @@ Public Class Manager
         Process.Start("\TextMarshal\tmlog.log")
     End Sub
 
-    Private Sub Manager_ResizeEnd(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
+    Private Sub Manager_SizeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         ' A width of -2 auto-sizes the last column so it fills the remaining width of the list.
         CfcValue.Width = -2
     End Sub
