@@ -126,9 +126,8 @@ Public Class Manager
                             Return Integer.TryParse(s, Buffer)
                         End Function
         Dim IsTime = Function(s) As Boolean
-                         ' The starting value doesn't matter; TryParse overwrites it. Parsing
-                         ' follows the current culture and accepts times as well as dates.
-                         Dim Buffer As Date = #12/20/1998#
+                         ' Parsing follows the current culture and accepts times as well as dates.
+                         Dim Buffer As Date
                          Return Date.TryParse(s, Buffer)
                      End Function
         ' For the times whose descriptions say to leave them blank to disable them.
@@ -400,7 +399,7 @@ Public Class Manager
             Case SpecialSetting.ConnTest
                 'Try to connect
                 Try
-                    ' Using also releases the connection when the test fails.
+                    ' Using closes the connection, also when the test fails.
                     Using TestConn As New OdbcConnection
                         TestConn.ConnectionString = GetConString()
                         TestConn.Open()
@@ -410,8 +409,6 @@ Public Class Manager
                         ' connection.
                         AuthCmd.CommandText = SosAuthCommand
                         AuthCmd.ExecuteNonQuery()
-
-                        TestConn.Dispose() 'Actually close the connection
                     End Using
 
                     MsgBox("The connection test was successful.", MsgBoxStyle.Information)
